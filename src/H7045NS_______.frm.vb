@@ -169,6 +169,7 @@ Partial Public Class mFrmF7045HT
 
         '基本設定
         gstrVER = "Ver " & Me.ProductVersion
+        gstrPGMID = C_PGMID
 
         gstrAPL_PATH = Application.StartupPath                      'ｱﾌﾟﾘケーションパス
         ' mstrPATH must hold the startup folder before pfc共通開始 is called below.
@@ -246,6 +247,7 @@ Partial Public Class mFrmF7045HT
         gintIni会社 = gobjCommDB.Xml初期設定.Xml会社
         gintIni店舗 = gobjCommDB.Xml初期設定.Xml店舗
         gstrIni名称 = gobjCommDB.Xml初期設定.Xml名称
+        gstrName = gstrIni名称
         gintIni端末 = gobjCommDB.Xml初期設定.Xml端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者

@@ -11,6 +11,8 @@ Partial Public Class mFrmF7045HT
             ' The slashes are removed and the remaining digits are converted to Integer. That
             ' number is the date used for reading, updating and logging.
             mintdate = Replace(.txt日付From.Text, "/", "")
+            .txt店舗From.Text = mintTENPO_S
+            .txt店舗To.Text = mintTENPO_E
         End With
 
         Call Fnc適用データ取得処理()
@@ -468,12 +470,28 @@ Partial Public Class mFrmF7045HT
                         .CntFP.Refresh()
 
                         If FncKakuDoUp_Sitz_Out() = True Then
-
-                            .CntFP.mcntFPstrMsg = "格下格上データー後処理中です。"
+                            .CntFP.mcntFPstrMsg = "格下格上データー新規商品作成処理中です。"
                             .CntFP.cntsubFP_Disp(5)
                             .CntFP.Refresh()
 
-                            If FncKakuDoUp_End_UpDate() Then
+                            If FncKakuDoUp_NEW_Syohn() = True Then
+                                .CntFP.mcntFPstrMsg = "格下格上データー売価原価変更処理中です。"
+                                .CntFP.cntsubFP_Disp(5)
+                                .CntFP.Refresh()
+
+                                If FncKakuDoUp_UpDate_Syohn() = True Then
+
+                                    .CntFP.mcntFPstrMsg = "格下格上データー後処理中です。"
+                                    .CntFP.cntsubFP_Disp(5)
+                                    .CntFP.Refresh()
+
+                                    If FncKakuDoUp_End_UpDate() Then
+                                    Else
+                                        blnReturn = False
+                                    End If
+                                Else
+                                    blnReturn = False
+                                End If
                             Else
                                 blnReturn = False
                             End If
