@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Program-wide values of H7045NS, the shared objects, and Sub Main.
 ''' </summary>
-Module mdlMain
+Public Module mdlMain
 
     Public mcnnMate As New OracleConnection
     Public mtrnOracle As OracleTransaction

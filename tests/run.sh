@@ -1,0 +1,20 @@
+#!/usr/bin/env bash
+# Builds the program and its tests, then runs the tests under Mono inside xvfb-run.
+set -euo pipefail
+root=$(cd "$(dirname "$0")/.." && pwd)
+"$root/setup-db.sh"
+dotnet build "$root/tests/H7045NS.Tests" -v q -nologo
+bin=$root/tests/H7045NS.Tests/bin/Debug/net48
+cp "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/* "$bin/"
+cd "$bin"
+rm -f "$root/tests/results.xml"
+set +e
+MONO_IOMAP=all xvfb-run -a -s "-screen 0 1024x768x24" mono xunit.console.exe H7045NS.Tests.dll -parallel none -noshadow -xml "$root/tests/results.xml" "$@"
+rc=$?
+set -e
+python3 - "$root/tests/results.xml" <<'PY'
+import sys, xml.etree.ElementTree as ET
+a = ET.parse(sys.argv[1]).getroot().find('assembly')
+print(f"{a.get('passed')} passed, {a.get('failed')} failed")
+PY
+exit $rc
