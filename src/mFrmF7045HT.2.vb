@@ -417,14 +417,13 @@ Partial Public Class mFrmF7045HT
                     FrmH_SET = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
-                ' 1 saves the operator and closes both this form and the range form.
+                ' 1 saves the operator and closes the range form; this form closes once ShowDialog returns.
                 Case 1
 
                     mblnFrmChg_Cancel = True
                     glngIni担当者 = .glngIni担当者
 
                     .Close()
-                    Me.Close()
 
                 Case 3
                     mblnFrmChg_Cancel = True

@@ -9,7 +9,7 @@ cp "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/n
 cd "$bin"
 rm -f "$root/tests/results.xml"
 set +e
-MONO_IOMAP=all xvfb-run -a -s "-screen 0 1024x768x24" mono xunit.console.exe H7045NS.Tests.dll -parallel none -noshadow -xml "$root/tests/results.xml" "$@"
+MONO_IOMAP=all xvfb-run -a -s "-screen 0 1024x768x24" mono xunit.console.exe H7045NS.Tests.dll -parallel none -noshadow -appdomains denied -xml "$root/tests/results.xml" "$@"
 rc=$?
 set -e
 python3 - "$root/tests/results.xml" <<'PY'

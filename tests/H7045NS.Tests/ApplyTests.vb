@@ -28,17 +28,35 @@ Public Class ApplyTests
         RunProgram(blnAuto:=True, intDate:=20261220)
 
         Dim dtb As DataTable = Sql("SELECT UKIN, DKIN FROM SYOHN WHERE TENPO = 101")
-        Assert.Equal(800D, dtb.Rows(0)("UKIN"))
-        Assert.Equal(500D, dtb.Rows(0)("DKIN"))
+        Assert.Equal(800D, CDec(dtb.Rows(0)("UKIN")))
+        Assert.Equal(500D, CDec(dtb.Rows(0)("DKIN")))
         Assert.Equal(1, Count("KAKUDOUP WHERE TEKIYO = 1 AND PGMID = 'H7045NS'"))
         dtb = Sql("SELECT KUBN, FRKUBN, UKEI, DKEI FROM IDOTZ")
         Assert.Equal(1, dtb.Rows.Count)
         Assert.Equal(11, dtb.Rows(0)("KUBN"))
         Assert.Equal(3, dtb.Rows(0)("FRKUBN"))
-        Assert.Equal(1000D, dtb.Rows(0)("UKEI"))
-        Assert.Equal(500D, dtb.Rows(0)("DKEI"))
+        Assert.Equal(1000D, CDec(dtb.Rows(0)("UKEI")))
+        Assert.Equal(500D, CDec(dtb.Rows(0)("DKEI")))
         Assert.Empty(Messages)
         Assert.Contains("格下格上適用は正常終了しました。 ,適用日付 : 20261220", LogText())
+    End Sub
+
+    <Fact>
+    Public Sub AutoArgumentAppliesTodayBeforeNoonAndTomorrowFromNoon()
+        SeedMasters(3, 0, 3, 0)
+        SeedProduct(101, JAN, 1000, 600)
+        Dim intTomorrow As Integer = CInt(Format(Now.AddDays(1), "yyyyMMdd"))
+        SeedRecord(0, 101, 1, JAN, Today, 1, 1, 1000, 800, 600, 500)
+        SeedRecord(0, 101, 1, JAN, intTomorrow, 1, 1, 800, 700, 500, 400)
+
+        Dim psi As New ProcessStartInfo("mono", "H7045NS.exe AUTO") With {.WorkingDirectory = AppDir, .UseShellExecute = False}
+        Using prc As Process = Process.Start(psi)
+            Assert.True(prc.WaitForExit(60000))
+        End Using
+
+        Dim intApplied As Integer = If(Now.Hour < 12, Today, intTomorrow)
+        Assert.Equal(intApplied, Sql("SELECT SDATE FROM KAKUDOUP WHERE TEKIYO = 1").Rows.Cast(Of DataRow).Single()("SDATE"))
+        Assert.Equal(If(Now.Hour < 12, 800D, 700D), CDec(Sql("SELECT UKIN FROM SYOHN").Rows(0)(0)))
     End Sub
 
     <Fact>
@@ -53,8 +71,8 @@ Public Class ApplyTests
         Assert.Contains("格下格上適用は正常終了しました。", Messages)
         Dim dtb As DataTable = Sql("SELECT KUBN, GYO, DKEI, UKEI FROM SIRTZ ORDER BY KUBN, GYO")
         Assert.Equal({"3/1", "3/999", "4/1", "4/999"}, dtb.Rows.Cast(Of DataRow).Select(Function(r) r("KUBN") & "/" & r("GYO")))
-        Assert.Equal(500D, dtb.Rows(1)("DKEI"))
-        Assert.Equal(1000D, dtb.Rows(3)("UKEI"))
+        Assert.Equal(500D, CDec(dtb.Rows(1)("DKEI")))
+        Assert.Equal(1000D, CDec(dtb.Rows(3)("UKEI")))
         Assert.Equal(4, Count("SIRTZ_MON"))
         Assert.Equal(1, Count("KAKUDOUP WHERE TEKIYO = 1"))
     End Sub
@@ -69,7 +87,7 @@ Public Class ApplyTests
         ApplyInteractive(20261220)
 
         Assert.Equal(0, Count("KAKUDOUP WHERE TEKIYO = 1"))
-        Assert.Equal(1000D, Sql("SELECT UKIN FROM SYOHN").Rows(0)(0))
+        Assert.Equal(1000D, CDec(Sql("SELECT UKIN FROM SYOHN").Rows(0)(0)))
     End Sub
 
     <Fact>
@@ -117,7 +135,7 @@ Public Class ApplyTests
         Assert.Equal(1, Count("IDOTZ"))
         Assert.Equal(1, Count("SIRTZ WHERE KUBN = 3 AND GYO = 1"))
         Assert.Equal(0, Count("SIRTZ WHERE KUBN = 4"))
-        Assert.Equal(1200D, Sql("SELECT UKIN FROM SYOHN WHERE CD = :C", "C", JAN + 1).Rows(0)(0))
+        Assert.Equal(1200D, CDec(Sql("SELECT UKIN FROM SYOHN WHERE CD = :C", "C", JAN + 1).Rows(0)(0)))
     End Sub
 
     <Fact>
@@ -151,9 +169,9 @@ Public Class ApplyTests
         ApplyInteractive(20191001)
 
         Dim dtb As DataTable = Sql("SELECT S_DATE, DKEI, TAXKIN FROM SIRTZ WHERE GYO = 999 ORDER BY S_DATE")
-        Assert.Equal(500D, dtb.Rows(0)("DKEI"))
-        Assert.Equal(40D, dtb.Rows(0)("TAXKIN"))
-        Assert.Equal(50D, dtb.Rows(1)("TAXKIN"))
+        Assert.Equal(500D, CDec(dtb.Rows(0)("DKEI")))
+        Assert.Equal(40D, CDec(dtb.Rows(0)("TAXKIN")))
+        Assert.Equal(50D, CDec(dtb.Rows(1)("TAXKIN")))
     End Sub
 
 End Class

@@ -108,6 +108,8 @@ Public Module TestHost
     Public Sub RunProgram(Optional ByVal onShown As Action = Nothing, Optional ByVal blnAuto As Boolean = False, Optional ByVal intDate As Integer = 0)
         NewGlobals()
         Dim frmMain As New mFrmF7045HT
+        ' The program reads its arguments in Load; those of this test runner are not the program's.
+        AddHandler frmMain.Load, Sub() Array.Clear(gudtCommandData, 0, gudtCommandData.Length)
         If blnAuto Then
             frmMain.PblnAutoRun = True
             frmMain.PintRunDate = intDate
