@@ -341,6 +341,8 @@ Partial Public Class mFrmF7045HT
         mstrCommand = Command()
 
         subXml_画面定義_Read()
+        ' A layout file that can't be read has already closed this form, and subClose has cleared the objects.
+        If gobjCommDB Is Nothing Then Exit Sub
 
 
         'システムマスタより期首月と締日を求める
@@ -365,6 +367,7 @@ Partial Public Class mFrmF7045HT
 
         ' Stays True through the whole dialog setup below and is cleared only just before
         ' ShowDialog.
+        If gobjCommDB Is Nothing Then Exit Sub
         mblnFrmChg_Cancel = True '--- 2010/07/07
 
 

@@ -20,17 +20,22 @@ Public Class ApplyTests
     End Sub
 
     <Fact>
-    Public Sub UnattendedRunAppliesTheGivenDateAndLogs()
+    Public Sub UnattendedRunAppliesTheGivenDateAndStoresAndLogs()
         SeedMasters(3, 0, 3, 0)
         SeedProduct(101, JAN, 1000, 600)
         SeedRecord(0, 101, 1, JAN, 20261220, 1, 1, 1000, 800, 600, 500)
+        SeedProduct(201, JAN, 1000, 600)
+        SeedRecord(0, 201, 1, JAN, 20261220, 1, 1, 1000, 800, 600, 500)
+        SeedRecord(0, 101, 1, JAN, 20261221, 1, 1, 1000, 700, 600, 500)
 
-        RunProgram(blnAuto:=True, intDate:=20261220)
+        RunProgram(blnAuto:=True, intDate:=20261220, intTenpoS:=100, intTenpoE:=199)
 
-        Dim dtb As DataTable = Sql("SELECT UKIN, DKIN FROM SYOHN WHERE TENPO = 101")
+        Dim dtb As DataTable = Sql("SELECT UKIN, DKIN FROM SYOHN ORDER BY TENPO")
         Assert.Equal(800D, CDec(dtb.Rows(0)("UKIN")))
         Assert.Equal(500D, CDec(dtb.Rows(0)("DKIN")))
-        Assert.Equal(1, Count("KAKUDOUP WHERE TEKIYO = 1 AND PGMID = 'H7045NS'"))
+        Assert.Equal(1000D, CDec(dtb.Rows(1)("UKIN")))
+        Assert.Equal(1, Count("KAKUDOUP WHERE TEKIYO = 1 AND PGMID = 'H7045NS' AND TENPO = 101 AND SDATE = 20261220"))
+        Assert.Equal(1, Count("KAKUDOUP WHERE TEKIYO = 1"))
         dtb = Sql("SELECT KUBN, FRKUBN, UKEI, DKEI FROM IDOTZ")
         Assert.Equal(1, dtb.Rows.Count)
         Assert.Equal(11, dtb.Rows(0)("KUBN"))

@@ -103,9 +103,10 @@ Public Module TestHost
 
     ''' <summary>
     ''' Runs the program until it closes. onShown runs once the range dialog is up; with blnAuto
-    ''' the form is started as a calling program starts the unattended run.
+    ''' the form is started as a calling program starts the unattended run, with date and store range.
     ''' </summary>
-    Public Sub RunProgram(Optional ByVal onShown As Action = Nothing, Optional ByVal blnAuto As Boolean = False, Optional ByVal intDate As Integer = 0)
+    Public Sub RunProgram(Optional ByVal onShown As Action = Nothing, Optional ByVal blnAuto As Boolean = False, Optional ByVal intDate As Integer = 0,
+                          Optional ByVal intTenpoS As Integer = 0, Optional ByVal intTenpoE As Integer = 99999)
         NewGlobals()
         Dim frmMain As New mFrmF7045HT
         ' The program reads its arguments in Load; those of this test runner are not the program's.
@@ -113,6 +114,8 @@ Public Module TestHost
         If blnAuto Then
             frmMain.PblnAutoRun = True
             frmMain.PintRunDate = intDate
+            frmMain.PintTenpo_S = intTenpoS
+            frmMain.PintTenpo_E = intTenpoE
         End If
         If onShown IsNot Nothing Then
             AddHandler gFrmプリント範囲.Shown, Sub() gFrmプリント範囲.BeginInvoke(onShown)
