@@ -7,17 +7,24 @@ Public Class ApplyTests
         ResetAll()
     End Sub
 
-    ''' <summary>Sets the apply date and group on the range dialog, applies (F12) and ends (F1).</summary>
-    Private Shared Sub ApplyInteractive(ByVal intDate As Integer, Optional ByVal strGroup As String = "9", Optional ByVal intTimes As Integer = 1)
+    ''' <summary>
+    ''' Sets the apply date and group on the range dialog, applies (F12) and ends (F1); returns the
+    ''' key bar's progress bar (value/maximum) as the apply left it.
+    ''' </summary>
+    Private Shared Function ApplyInteractive(ByVal intDate As Integer, Optional ByVal strGroup As String = "9", Optional ByVal intTimes As Integer = 1) As String
+        Dim strProgress As String = Nothing
         RunProgram(Sub()
                        gFrmプリント範囲.txt日付From.Text = Format(intDate, "0000/00/00")
                        gFrmプリント範囲.txtレポートFrom.Text = strGroup
                        For i As Integer = 1 To intTimes
                            PressKey(12)
                        Next
+                       Dim pbr As ProgressBar = gFrmプリント範囲.CntFP.Controls.OfType(Of ProgressBar).Single()
+                       strProgress = pbr.Value & "/" & pbr.Maximum
                        PressKey(1)
                    End Sub)
-    End Sub
+        Return strProgress
+    End Function
 
     <Fact>
     Public Sub UnattendedRunAppliesTheGivenDateAndStoresAndLogs()
@@ -70,7 +77,7 @@ Public Class ApplyTests
         SeedProduct(101, JAN, 1000, 600)
         SeedRecord(0, 101, 1, JAN, 20261220, 1, 1, 1000, 800, 600, 500)
 
-        ApplyInteractive(20261220)
+        Assert.Equal("1/1", ApplyInteractive(20261220))
 
         Assert.Contains(Messages, Function(m) m.Contains("本日分ではありません"))
         Assert.Contains("格下格上適用は正常終了しました。", Messages)
