@@ -149,12 +149,8 @@ Namespace clsCommDB
 
         ''' <summary>The first value of a query; parameters come as name, value pairs.</summary>
         Private Function pfcScalar(ByVal strSQL As String, ByVal ParamArray objParam() As Object) As Object
-            Using cmd As New OracleCommand(strSQL, mcnnMate)
-                For i As Integer = 0 To objParam.Length - 2 Step 2
-                    cmd.Parameters.Add(objParam(i), objParam(i + 1))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
+            Dim dtb As DataTable = FncSQL_Table(mcnnMate, Nothing, strSQL, objParam)
+            Return If(dtb.Rows.Count = 0, Nothing, dtb.Rows(0)(0))
         End Function
 
     End Class

@@ -96,10 +96,6 @@ Namespace Oracle.DataAccess.Client
             Return mcmd.ExecuteNonQuery()
         End Function
 
-        Public Function ExecuteScalar() As Object
-            Return mcmd.ExecuteScalar()
-        End Function
-
         Public Sub Dispose() Implements IDisposable.Dispose
             mcmd.Dispose()
         End Sub
