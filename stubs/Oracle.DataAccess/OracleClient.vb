@@ -55,10 +55,6 @@ Namespace Oracle.DataAccess.Client
         Public Sub Commit()
             mtrn.Commit()
         End Sub
-
-        Public Sub Rollback()
-            mtrn.Rollback()
-        End Sub
     End Class
 
     Public Class OracleParameterCollection
