@@ -153,6 +153,7 @@ Partial Public Class mFrmF7045HT
         gobjKakuDoUp = Nothing
 
         gFrmMs_Get = Nothing   'マスター参照画面
+        gFrmプリント範囲.Dispose()
         gFrmプリント範囲 = Nothing
         gobjIDOT = Nothing
         gobjSITZ = Nothing

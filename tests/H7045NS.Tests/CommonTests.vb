@@ -7,7 +7,9 @@ Public Class CommonTests
 
     <Fact>
     Public Sub StartAndEndAreLoggedAndTheOperatorIsWrittenBack()
+        Dim dlg As Form = Nothing
         RunProgram(Sub()
+                       dlg = gFrmプリント範囲
                        gFrmプリント範囲.glngIni担当者 = 42
                        PressKey(1)
                    End Sub)
@@ -19,6 +21,8 @@ Public Class CommonTests
         Assert.Contains("<Xml担当者>00042</Xml担当者>", strIni)
         Assert.Equal("H7045NS", gstrPGMID)
         Assert.Equal("本部", gstrName)
+        ' The range dialog is released as the program lets it go, so no finalizer touches it at exit.
+        Assert.True(dlg.IsDisposed)
     End Sub
 
     <Fact>
