@@ -199,6 +199,7 @@ Namespace Frmプリント範囲
             For Each cbo As ComboBox In New ComboBox() {cbo店舗From, cbo店舗To}
                 cbo.DropDownStyle = ComboBoxStyle.DropDownList
                 cbo.DropDownWidth = 200
+                cbo.ItemHeight = 18
                 cbo.Items.Clear()
                 For Each drw As DataRow In gdtbTenpo.Rows
                     cbo.Items.Add(drw("CD") & " " & drw("NAME"))

@@ -90,6 +90,7 @@ Public Class DialogTests
     Public Sub AStoreCodeShowsItsStoreName()
         SeedMasters(0, 0, 0, 0)
         Dim lstNames As New List(Of String)
+        Dim lstHeights As New List(Of Integer)
         RunProgram(Sub()
                        With gFrmプリント範囲
                            LeaveReport("0")
@@ -99,10 +100,15 @@ Public Class DialogTests
                            Next
                            .txt店舗To.Text = "102"
                            lstNames.Add(.lbl店舗NmTo.Text)
+                           ' Mono draws no list row that is shorter than its text.
+                           For Each cbo As ComboBox In {.cbo店舗From, .cbo店舗To}
+                               lstHeights.Add(cbo.ItemHeight - TextRenderer.MeasureText(CStr(cbo.Items(0)), cbo.Font).Height)
+                           Next
                        End With
                        PressKey(1)
                    End Sub)
         Assert.Equal({"渋谷店", "新宿店", "", "池袋店"}, lstNames)
+        Assert.All(lstHeights, Sub(intSpare) Assert.True(intSpare >= 0, "row shorter than its text by " & -intSpare))
     End Sub
 
     <Fact>
