@@ -414,6 +414,7 @@ Partial Public Class mFrmF7045HT
                 Case 17
                     FrmH_SET = New FrmHACYU_設定()
                     FrmH_SET.ShowDialog()
+                    FrmH_SET.Dispose()
                     FrmH_SET = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
@@ -810,7 +811,7 @@ Partial Public Class mFrmF7045HT
 
         End With
 
-        Call Fnc適用データ取得処理()
+        If Fnc適用データ取得処理() = False Then Exit Sub
 
         '適用データ(gdtbKakuDoUp)のレコード数カウント
         mdecRec_Cnt = gdtbKakuDoUp.Rows.Count

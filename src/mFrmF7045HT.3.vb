@@ -15,9 +15,10 @@ Partial Public Class mFrmF7045HT
             .txt店舗To.Text = mintTENPO_E
         End With
 
-        Call Fnc適用データ取得処理()
+        ' A read that failed has logged its error and stops the run here.
+        If Fnc適用データ取得処理() = False Then Exit Sub
 
-        ' Whether to continue depends only on this row count.
+        ' Otherwise whether to continue depends only on this row count.
         mdecRec_Cnt = gdtbKakuDoUp.Rows.Count
 
         If mdecRec_Cnt > 0 Then
@@ -367,8 +368,8 @@ Partial Public Class mFrmF7045HT
 
     End Sub
     ''' <summary>
-    ''' This always returns True, so callers go by the row count. The records are sorted by DENP and
-    ''' GYO.
+    ''' False when the records can't be read; else callers go by the row count. The records are
+    ''' sorted by DENP and GYO.
     ''' </summary>
     Private Function Fnc適用データ取得処理() As Boolean
 
@@ -407,6 +408,8 @@ Partial Public Class mFrmF7045HT
 
             End If
 
+        Else
+            mblnReturn = False
         End If
 
         Return mblnReturn
@@ -434,58 +437,62 @@ Partial Public Class mFrmF7045HT
     ''' <summary>
     ''' Numbering and purchase preparation run before any transaction is opened. The transfer
     ''' output, the purchase output and the record update share one transaction, and Commit is
-    ''' reached only when every step returned True.
+    ''' reached only when every step returned True; otherwise the transaction is rolled back.
     ''' </summary>
     Private Function Fnc適用データ実行処理() As Boolean
 
         Dim blnReturn As Boolean = True
 
-        With gFrmプリント範囲
-            .CntFP.mcntFPstrMsg = "格下格上データー振替処理中です。"
-            .CntFP.cntsubFP_Disp(5)
-            .CntFP.Refresh()
-
-            If FncKakuDOUP_Frikae_Syori() = True Then
-                .CntFP.mcntFPstrMsg = "格下格上データー仕入処理中です。"
+        Try
+            With gFrmプリント範囲
+                .CntFP.mcntFPstrMsg = "格下格上データー振替処理中です。"
                 .CntFP.cntsubFP_Disp(5)
                 .CntFP.Refresh()
 
-                If FncKakuDOUP_Sitz_Syori() = True Then
-                    gobjIDOT.Sub初期設定()
-                    gobjSITZ.Sub初期設定()
-
-                    ' gobjKakuDoUp also receives this transaction in FncKakuDoUp_End_UpDate, so
-                    ' the record update commits together with the transfers and purchases.
-                    mtrnOracle = mcnnMate.BeginTransaction
-                    gobjIDOT.mtrnOracle = mtrnOracle
-                    gobjSITZ.mtrnOracle = mtrnOracle
-
-                    .CntFP.mcntFPstrMsg = "格下格上データー振替作成処理中です。"
+                If FncKakuDOUP_Frikae_Syori() = True Then
+                    .CntFP.mcntFPstrMsg = "格下格上データー仕入処理中です。"
                     .CntFP.cntsubFP_Disp(5)
                     .CntFP.Refresh()
 
-                    If FncKakuDoUp_Furikae_Out() = True Then
-                        .CntFP.mcntFPstrMsg = "格下格上データー仕入作成処理中です。"
+                    If FncKakuDOUP_Sitz_Syori() = True Then
+                        gobjIDOT.Sub初期設定()
+                        gobjSITZ.Sub初期設定()
+
+                        ' gobjKakuDoUp also receives this transaction in FncKakuDoUp_End_UpDate, so
+                        ' the record update commits together with the transfers and purchases.
+                        mtrnOracle = mcnnMate.BeginTransaction
+                        gobjIDOT.mtrnOracle = mtrnOracle
+                        gobjSITZ.mtrnOracle = mtrnOracle
+
+                        .CntFP.mcntFPstrMsg = "格下格上データー振替作成処理中です。"
                         .CntFP.cntsubFP_Disp(5)
                         .CntFP.Refresh()
 
-                        If FncKakuDoUp_Sitz_Out() = True Then
-                            .CntFP.mcntFPstrMsg = "格下格上データー新規商品作成処理中です。"
+                        If FncKakuDoUp_Furikae_Out() = True Then
+                            .CntFP.mcntFPstrMsg = "格下格上データー仕入作成処理中です。"
                             .CntFP.cntsubFP_Disp(5)
                             .CntFP.Refresh()
 
-                            If FncKakuDoUp_NEW_Syohn() = True Then
-                                .CntFP.mcntFPstrMsg = "格下格上データー売価原価変更処理中です。"
+                            If FncKakuDoUp_Sitz_Out() = True Then
+                                .CntFP.mcntFPstrMsg = "格下格上データー新規商品作成処理中です。"
                                 .CntFP.cntsubFP_Disp(5)
                                 .CntFP.Refresh()
 
-                                If FncKakuDoUp_UpDate_Syohn() = True Then
-
-                                    .CntFP.mcntFPstrMsg = "格下格上データー後処理中です。"
+                                If FncKakuDoUp_NEW_Syohn() = True Then
+                                    .CntFP.mcntFPstrMsg = "格下格上データー売価原価変更処理中です。"
                                     .CntFP.cntsubFP_Disp(5)
                                     .CntFP.Refresh()
 
-                                    If FncKakuDoUp_End_UpDate() Then
+                                    If FncKakuDoUp_UpDate_Syohn() = True Then
+
+                                        .CntFP.mcntFPstrMsg = "格下格上データー後処理中です。"
+                                        .CntFP.cntsubFP_Disp(5)
+                                        .CntFP.Refresh()
+
+                                        If FncKakuDoUp_End_UpDate() Then
+                                        Else
+                                            blnReturn = False
+                                        End If
                                     Else
                                         blnReturn = False
                                     End If
@@ -504,26 +511,32 @@ Partial Public Class mFrmF7045HT
                 Else
                     blnReturn = False
                 End If
-            Else
-                blnReturn = False
-            End If
-            .CntFP.mcntFPstrMsg = ""
-            .CntFP.cntsubFP_Disp(5)
-            .CntFP.Refresh()
+                .CntFP.mcntFPstrMsg = ""
+                .CntFP.cntsubFP_Disp(5)
+                .CntFP.Refresh()
 
-            If blnReturn = True Then
-                mtrnOracle.Commit()
-                gobjCommDB.psbログ出力("H7045NS,格下格上適用は正常終了しました。 " & ",適用日付 : " & mintdate & _
-                                       " ,データー数 : " & Format(gdtbKakuDoUp.Rows.Count, "0"))
+                If blnReturn = True Then
+                    mtrnOracle.Commit()
+                    mtrnOracle = Nothing
+                    gobjCommDB.psbログ出力("H7045NS,格下格上適用は正常終了しました。 " & ",適用日付 : " & mintdate & _
+                                           " ,データー数 : " & Format(gdtbKakuDoUp.Rows.Count, "0"))
 
-                ' The message box appears only in interactive runs.
-                If gblnAutoRun = False Then
-                    MsgBox("格下格上適用は正常終了しました。")
+                    ' The message box appears only in interactive runs.
+                    If gblnAutoRun = False Then
+                        MsgBox("格下格上適用は正常終了しました。")
+                    End If
+
                 End If
 
+            End With
+        Finally
+            ' A transaction that a False or an exception left uncommitted is rolled back, so no
+            ' partial work stays pending on the connection.
+            If mtrnOracle IsNot Nothing Then
+                mtrnOracle.Rollback()
+                mtrnOracle = Nothing
             End If
-
-        End With
+        End Try
 
         Return blnReturn
 

@@ -953,8 +953,8 @@ ikou3:
             Next
 
             ' The last slip has no following change to trigger it, so it is sent here. When no row
-            ' qualified, wkDENP_OLD is still 0 and nothing is sent.
-            If wkDENP_OLD > 0 Then
+            ' qualified, wkDENP_OLD is still 0 and nothing is sent; after a failed send, neither.
+            If wkDENP_OLD > 0 AndAlso FncKakuDoUp_Sitz_OutD Then
 
                 If FncSitz_Instrt_Go() Then
 
@@ -968,7 +968,8 @@ ikou3:
 
         End If
 
-        If gintKAKU_D_UpFlag = 91 Then
+        ' A failed KUBN 1 pass sends no KUBN 5 slips.
+        If gintKAKU_D_UpFlag = 91 AndAlso FncKakuDoUp_Sitz_OutD Then
 
             ' The reset stops the first KUBN 5 row from being treated as a continuation of the
             ' last KUBN 1 slip, which the first pass already sent.
@@ -1016,7 +1017,7 @@ ikou3:
 
             Next
 
-            If wkDENP_OLD > 0 Then
+            If wkDENP_OLD > 0 AndAlso FncKakuDoUp_Sitz_OutD Then
 
                 If FncSitz_Instrt_Go() Then
 

@@ -106,8 +106,8 @@ Partial Public Class mFrmF7045HT
 
             ' No change of number follows the last voucher, so it is written here. intOldDenp
             ' stays 0 when no row had KUBN 1 and a positive SIRU_DENP, and then nothing is
-            ' written.
-            If intOldDenp > 0 Then
+            ' written; nor is anything after a failed write.
+            If intOldDenp > 0 AndAlso FncKakuDoUp_Sitz_OutU Then
                 If FncSitz_Instrt_Go() = False Then
                     FncKakuDoUp_Sitz_OutU = False
                 End If
@@ -116,7 +116,8 @@ Partial Public Class mFrmF7045HT
 
 
         '仕入返品_出力
-        If gintKAKU_U_UpFlag = 91 Then
+        ' A failed KUBN 1 pass writes no KUBN 5 vouchers.
+        If gintKAKU_U_UpFlag = 91 AndAlso FncKakuDoUp_Sitz_OutU Then
             '仕入返品_出力
 
             intOldDenp = 0
@@ -152,7 +153,7 @@ Partial Public Class mFrmF7045HT
                 End If
             Next intLoopSub
 
-            If intOldDenp > 0 Then
+            If intOldDenp > 0 AndAlso FncKakuDoUp_Sitz_OutU Then
                 If FncSitz_Instrt_Go() = False Then
                     FncKakuDoUp_Sitz_OutU = False
                 End If
@@ -605,7 +606,7 @@ Partial Public Class mFrmF7045HT
                 End If
             Next intLoopSub
 
-            If intOldDenp > 0 Then
+            If intOldDenp > 0 AndAlso FncKakuDoUp_Furikae_Out Then
                 If FncIDOTZ_Instrt_Go() = False Then
                     FncKakuDoUp_Furikae_Out = False
                 End If
@@ -649,7 +650,7 @@ Partial Public Class mFrmF7045HT
                     End If
                 Next intLoopSub
 
-                If intOldDenp > 0 Then
+                If intOldDenp > 0 AndAlso FncKakuDoUp_Furikae_Out Then
                     If FncIDOTZ_Instrt_Go() = False Then
                         FncKakuDoUp_Furikae_Out = False
                     End If

@@ -55,6 +55,10 @@ Namespace Oracle.DataAccess.Client
         Public Sub Commit()
             mtrn.Commit()
         End Sub
+
+        Public Sub Rollback()
+            mtrn.Rollback()
+        End Sub
     End Class
 
     Public Class OracleParameterCollection

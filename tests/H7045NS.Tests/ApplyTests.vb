@@ -116,6 +116,23 @@ Public Class ApplyTests
     End Sub
 
     <Fact>
+    Public Sub AFailedApplyIsRolledBackAndTheNextApplyCommits()
+        SeedMasters(91, 0, 91, 0)
+        SeedProduct(101, JAN, 1000, 600)
+        SeedRecord(0, 101, 1, JAN, Today, 1, 1, 1000, 800, 600, 500)
+        ' A slip already holds the first slip number, so the first apply fails on its insert.
+        Sql("INSERT INTO SIRTZ (KAISYA, S_DATE, TENPO, KUBN, SEQ, GYO, SIIRE, DDATE, DENP, CYOUAI) VALUES (1, :D, 101, 3, 1, 1, 10, :D, 1, 0)", "D", Today)
+
+        ApplyInteractive(Today, intTimes:=2)
+
+        Assert.Equal({"格下格上適用は正常終了しました。"}, Messages)
+        Assert.Contains("仕入伝票作成エラー", LogText())
+        Assert.Equal(800D, CDec(Sql("SELECT UKIN FROM SYOHN").Rows(0)(0)))
+        Assert.Equal(1, Count("KAKUDOUP WHERE TEKIYO = 1"))
+        Assert.Equal(5, Count("SIRTZ"))
+    End Sub
+
+    <Fact>
     Public Sub GroupRecordSpreadsOverItsStoresAndCopiesAMissingProduct()
         SeedMasters(0, 0, 0, 0)
         SeedProduct(101, JAN, 1000, 600)
