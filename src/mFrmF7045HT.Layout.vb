@@ -10,6 +10,48 @@ Partial Public Class mFrmF7045HT
     Private mstrXml画面定義_File As String
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     '　　Xmlデータ形式
+    ''2016/06/09 オリジナルXML設定用構造体
+    ''--------------------------------------------------
+    Structure XmlData
+        Public Xml名称 As String
+        Public Xmlタイトル As String
+        Public Xml店舗 As String
+        Public Xml年月 As String
+        Public Xml日付 As String
+        Public Xml大分類 As String
+        Public Xml分類 As String
+        Public Xml部門 As String
+        Public Xml仕入先 As String
+        Public Xmlメーカー As String
+        Public Xml商品 As String
+        Public Xml得意先 As String
+        Public Xml担当者 As String
+        Public Xmlクラス As String
+        Public Xml委託 As String
+        Public Xmlレポート As String
+        Public Xmlレジ As String
+        Public Xml品番 As String
+        Public Xmlカラー As String
+        Public Xmlサイズ As String
+        Public Xml季節 As String
+        Public Xml年月日 As String
+        Public Xml年月日２ As String
+        Public Xml年月日３ As String
+        Public Xml年月日４ As String
+        Public Xml年月日５ As String
+        Public Xml店舗１ As String
+        Public Xmlテンダー As String
+        Public Xmlチェック1 As String
+        Public Xmlチェック2 As String
+        Public Xmlラジオ1 As String
+        Public Xmlラジオ2 As String
+        Public Xmlラジオ3 As String
+        Public Xml帳票ヘッダーA As String
+        Public Xml帳票ヘッダーB As String
+        Public Xml帳票ヘッダーC As String
+        Public Xml帳票ヘッダーD As String
+        Public Xmlプリンター As String
+    End Structure
 
     Private mstrCommand As String
 
