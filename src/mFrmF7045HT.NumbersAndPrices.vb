@@ -26,7 +26,7 @@ Partial Public Class mFrmF7045HT
 
         Dim intTenpo As Integer
 
-        Dim intローカル = gdtbMain.Rows.Count
+        Dim intRecCnt = gdtbMain.Rows.Count
 
         Dim wkFpGamen As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
 
@@ -43,7 +43,7 @@ Partial Public Class mFrmF7045HT
 
             wkGYO = 0
 
-            For i = 0 To intローカル - 1
+            For i = 0 To intRecCnt - 1
 
                 ' The bar is redrawn every 10 rows (i = 0, 10, 20 …), showing i + 1.
                 If i Mod 10 = 0 Then
@@ -121,7 +121,7 @@ ikou3:
 
         ' Unlike the other steps, this one sets the bar total only after its loop and leaves the
         ' position at 0.
-        wkFpGamen.CntFP.mcntFPintPbar(0) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(0) = intRecCnt
         wkFpGamen.CntFP.mcntFPintPbar(1) = 0
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
@@ -219,13 +219,13 @@ ikou3:
         Dim wkS_Date As Integer
 
         Dim i As Integer
-        Dim intローカル = gdtbMain.Rows.Count
+        Dim intRecCnt = gdtbMain.Rows.Count
 
         Dim wkFpGamen As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
 
         Dim wkRow As DataRow
 
-        wkFpGamen.CntFP.mcntFPintPbar(0) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(0) = intRecCnt
         wkFpGamen.CntFP.mcntFPintPbar(1) = 0
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
@@ -239,7 +239,7 @@ ikou3:
             wkGYO = 0
             Idx_S_Date = -1
 
-            For i = 0 To intローカル - 1
+            For i = 0 To intRecCnt - 1
 
                 If i Mod 10 = 0 Then
                     wkFpGamen.CntFP.mcntFPintPbar(1) = i + 1
@@ -308,7 +308,7 @@ ikou3:
             wkGYO = 0
             Idx_S_Date = -1
 
-            For i = 0 To intローカル - 1
+            For i = 0 To intRecCnt - 1
 
                 If i Mod 10 = 0 Then
                     wkFpGamen.CntFP.mcntFPintPbar(1) = i + 1
@@ -363,7 +363,7 @@ ikou3:
 
         End If
 
-        wkFpGamen.CntFP.mcntFPintPbar(1) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(1) = intRecCnt
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
         wkFpGamen = Nothing
@@ -397,13 +397,13 @@ ikou3:
         Dim wkS_Date As Integer
 
         Dim i As Integer
-        Dim intローカル = gdtbMain.Rows.Count
+        Dim intRecCnt = gdtbMain.Rows.Count
 
         Dim wkFpGamen As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
 
         Dim wkRow As DataRow
 
-        wkFpGamen.CntFP.mcntFPintPbar(0) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(0) = intRecCnt
         wkFpGamen.CntFP.mcntFPintPbar(1) = 0
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
@@ -416,7 +416,7 @@ ikou3:
             wkGYO = 0
             Idx_S_Date = -1
 
-            For i = 0 To intローカル - 1
+            For i = 0 To intRecCnt - 1
 
                 If i Mod 10 = 0 Then
                     wkFpGamen.CntFP.mcntFPintPbar(1) = i + 1
@@ -477,7 +477,7 @@ ikou3:
             wkGYO = 0
             Idx_S_Date = -1
 
-            For i = 0 To intローカル - 1
+            For i = 0 To intRecCnt - 1
 
                 If i Mod 10 = 0 Then
                     wkFpGamen.CntFP.mcntFPintPbar(1) = i + 1
@@ -530,7 +530,7 @@ ikou3:
 
         End If
 
-        wkFpGamen.CntFP.mcntFPintPbar(1) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(1) = intRecCnt
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
         wkFpGamen = Nothing
@@ -545,16 +545,16 @@ ikou3:
         FncKakuDoUp_NEW_Syohn = True
 
         Dim i As Integer
-        Dim intローカル = gdtbMain.Rows.Count
+        Dim intRecCnt = gdtbMain.Rows.Count
         Dim wkRow As DataRow
 
         Dim wkFpGamen As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
 
-        wkFpGamen.CntFP.mcntFPintPbar(0) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(0) = intRecCnt
         wkFpGamen.CntFP.mcntFPintPbar(1) = 0
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
-        For i = 0 To intローカル - 1
+        For i = 0 To intRecCnt - 1
 
             If i Mod 10 = 0 Then
                 wkFpGamen.CntFP.mcntFPintPbar(1) = i + 1
@@ -583,7 +583,7 @@ ikou3:
             gobjCommDB.psbログ出力("H7045NS新規商品の作成に失敗しました。")
         End If
 
-        wkFpGamen.CntFP.mcntFPintPbar(1) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(1) = intRecCnt
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
         wkFpGamen = Nothing
@@ -675,17 +675,17 @@ ikou3:
         FncKakuDoUp_UpDate_Syohn = True
 
         Dim i As Integer
-        Dim intローカル = gdtbMain.Rows.Count
+        Dim intRecCnt = gdtbMain.Rows.Count
         Dim wkRow As DataRow
 
         Dim wkFpGamen As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
 
 
-        wkFpGamen.CntFP.mcntFPintPbar(0) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(0) = intRecCnt
         wkFpGamen.CntFP.mcntFPintPbar(1) = 0
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
-        For i = 0 To intローカル - 1
+        For i = 0 To intRecCnt - 1
 
             If i Mod 10 = 0 Then
                 wkFpGamen.CntFP.mcntFPintPbar(1) = i + 1
@@ -708,7 +708,7 @@ ikou3:
             gobjCommDB.psbログ出力("H7045NS商品売価原価変更に失敗しました。")
         End If
 
-        wkFpGamen.CntFP.mcntFPintPbar(1) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(1) = intRecCnt
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
         wkFpGamen = Nothing
@@ -851,7 +851,7 @@ ikou3:
 
         ' The count is taken before the table is replaced. The copy has the same number of rows,
         ' so the loops stay in range.
-        Dim intローカル = gdtbMain.Rows.Count
+        Dim intRecCnt = gdtbMain.Rows.Count
         Dim i As Integer
         Dim wkRow As DataRow
 
@@ -891,7 +891,7 @@ ikou3:
         Dim wkFpGamen As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
 
 
-        wkFpGamen.CntFP.mcntFPintPbar(0) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(0) = intRecCnt
         wkFpGamen.CntFP.mcntFPintPbar(1) = 0
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
@@ -907,7 +907,7 @@ ikou3:
 
             wkDENP_OLD = 0
 
-            For i = 0 To intローカル - 1
+            For i = 0 To intRecCnt - 1
 
                 If i Mod 10 = 0 Then
                     wkFpGamen.CntFP.mcntFPintPbar(1) = i + 1
@@ -975,7 +975,7 @@ ikou3:
             ' last KUBN 1 slip, which the first pass already sent.
             wkDENP_OLD = 0
 
-            For i = 0 To intローカル - 1
+            For i = 0 To intRecCnt - 1
 
                 If i Mod 10 = 0 Then
                     wkFpGamen.CntFP.mcntFPintPbar(1) = i + 1
@@ -1031,7 +1031,7 @@ ikou3:
 
         End If
 
-        wkFpGamen.CntFP.mcntFPintPbar(1) = intローカル
+        wkFpGamen.CntFP.mcntFPintPbar(1) = intRecCnt
         wkFpGamen.CntFP.cntsubFP_Disp(6)
         wkFpGamen.CntFP.Refresh()
         wkFpGamen = Nothing
