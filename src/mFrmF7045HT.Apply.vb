@@ -95,7 +95,7 @@ Partial Public Class mFrmF7045HT
 
                 wRow = gdtbKakuDoUp.Rows(I)
 
-                ' Item is shared state read by SubgdtnMain_In_syori, so every field must be filled
+                ' Item is shared state read by SubgdtbMain_In_Syori, so every field must be filled
                 ' before the call.
                 Item.intTenpoG = wRow("GRUP")
                 Item.intTenpo = wRow("TENPO")
@@ -136,7 +136,7 @@ Partial Public Class mFrmF7045HT
                 Item.intkisetu = wRow("KISETU")
 
                 Item.decKosu = wRow("KOSU")
-                SubgdtnMain_In_syori()
+                SubgdtbMain_In_Syori()
 
             Next I
 
@@ -182,7 +182,7 @@ Partial Public Class mFrmF7045HT
     ''' store with a code in 100-199, 200-299 or 300-399. GRUP 4 applies it to every listed store.
     ''' Any other value adds no rows.
     ''' </summary>
-    Private Sub SubgdtnMain_In_syori()
+    Private Sub SubgdtbMain_In_Syori()
         Dim I As Integer
         gdtbTenpo = gFrmプリント範囲.gdtbTenpo
         Dim wMaxKenSu As Integer = gdtbTenpo.Rows.Count
