@@ -930,12 +930,12 @@ ikou3:
                     ' one SIRD_DENP are set. wkDENP_OLD = 0 means nothing is pending yet.
                     If wkDENP <> wkDENP_OLD Then
                         If wkDENP_OLD = 0 Then
-                            SubSITZ_Date_Set(wkRow, 3)
+                            SubSITZ_Data_Set(wkRow, 3)
                             '出庫の確定がなかった場合
 
                         Else
                             If FncSitz_Instrt_Go() Then
-                                SubSITZ_Date_Set(wkRow, 3)
+                                SubSITZ_Data_Set(wkRow, 3)
                             Else
                                 FncKakuDoUp_Sitz_OutD = False
                                 Exit For
@@ -943,7 +943,7 @@ ikou3:
 
                         End If
                     Else
-                        SubSITZ_Date_Set(wkRow, 3)
+                        SubSITZ_Data_Set(wkRow, 3)
                     End If
 
                     wkDENP_OLD = wkDENP
@@ -995,12 +995,12 @@ ikou3:
 
                     If wkDENP <> wkDENP_OLD Then
                         If wkDENP_OLD = 0 Then
-                            SubSITZ_Date_Set(wkRow, 3)
+                            SubSITZ_Data_Set(wkRow, 3)
                             '出庫の確定がなかった場合
 
                         Else
                             If FncSitz_Instrt_Go() Then
-                                SubSITZ_Date_Set(wkRow, 3)
+                                SubSITZ_Data_Set(wkRow, 3)
                             Else
                                 FncKakuDoUp_Sitz_OutD = False
                                 Exit For
@@ -1008,7 +1008,7 @@ ikou3:
 
                         End If
                     Else
-                        SubSITZ_Date_Set(wkRow, 3)
+                        SubSITZ_Data_Set(wkRow, 3)
                     End If
 
                     wkDENP_OLD = wkDENP

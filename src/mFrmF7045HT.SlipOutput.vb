@@ -88,16 +88,16 @@ Partial Public Class mFrmF7045HT
                     ' loaded.
                     If intLoopC <> intOldDenp Then
                         If intOldDenp = 0 Then
-                            Call SubSITZ_Date_Set(rowMain, 4)
+                            Call SubSITZ_Data_Set(rowMain, 4)
                         ElseIf FncSitz_Instrt_Go() = True Then
                             '要書き込み
-                            Call SubSITZ_Date_Set(rowMain, 4)
+                            Call SubSITZ_Data_Set(rowMain, 4)
                         Else
                             FncKakuDoUp_Sitz_OutU = False
                             Exit For
                         End If
                     Else
-                        Call SubSITZ_Date_Set(rowMain, 4)
+                        Call SubSITZ_Data_Set(rowMain, 4)
                     End If
 
                     intOldDenp = intLoopC
@@ -137,16 +137,16 @@ Partial Public Class mFrmF7045HT
                     intLoopC = CInt(rowMain.Item("SIRU_DENP"))
                     If intLoopC <> intOldDenp Then
                         If intOldDenp = 0 Then
-                            Call SubSITZ_Date_Set(rowMain, 4)
+                            Call SubSITZ_Data_Set(rowMain, 4)
                         ElseIf FncSitz_Instrt_Go() = True Then
                             '要書き込み
-                            Call SubSITZ_Date_Set(rowMain, 4)
+                            Call SubSITZ_Data_Set(rowMain, 4)
                         Else
                             FncKakuDoUp_Sitz_OutU = False
                             Exit For
                         End If
                     Else
-                        Call SubSITZ_Date_Set(rowMain, 4)
+                        Call SubSITZ_Data_Set(rowMain, 4)
                     End If
 
                     intOldDenp = intLoopC
@@ -170,7 +170,7 @@ Partial Public Class mFrmF7045HT
     '機能:仕入・返品・追加の在庫異動データセット　
 
     '**************************************************************
-    Private Sub SubSITZ_Date_Set(ByVal Row As DataRow, ByVal intkubn As Integer)
+    Private Sub SubSITZ_Data_Set(ByVal Row As DataRow, ByVal intkubn As Integer)
         Dim intGyo As Integer
 
 
@@ -590,16 +590,16 @@ Partial Public Class mFrmF7045HT
                     If intLoopC <> intOldDenp Then
                         If intOldDenp = 0 Then
                             ' KUBN 1 rows go out as kind 11 and KUBN 5 rows as kind 12.
-                            Call SubIdoT_Date_Set(rowMain, 11)
+                            Call SubIdoT_Data_Set(rowMain, 11)
                         ElseIf FncIDOTZ_Instrt_Go() = True Then
                             '要書き込み
-                            Call SubIdoT_Date_Set(rowMain, 11)
+                            Call SubIdoT_Data_Set(rowMain, 11)
                         Else
                             FncKakuDoUp_Furikae_Out = False
                             Exit For
                         End If
                     Else
-                        Call SubIdoT_Date_Set(rowMain, 11)
+                        Call SubIdoT_Data_Set(rowMain, 11)
                     End If
 
                     intOldDenp = intLoopC
@@ -634,16 +634,16 @@ Partial Public Class mFrmF7045HT
                         intLoopC = CInt(rowMain.Item("IDO_DENP"))
                         If intLoopC <> intOldDenp Then
                             If intOldDenp = 0 Then
-                                Call SubIdoT_Date_Set(rowMain, 12)
+                                Call SubIdoT_Data_Set(rowMain, 12)
                             ElseIf FncIDOTZ_Instrt_Go() = True Then
                                 '要書き込み
-                                Call SubIdoT_Date_Set(rowMain, 12)
+                                Call SubIdoT_Data_Set(rowMain, 12)
                             Else
                                 FncKakuDoUp_Furikae_Out = False
                                 Exit For
                             End If
                         Else
-                            Call SubIdoT_Date_Set(rowMain, 12)
+                            Call SubIdoT_Data_Set(rowMain, 12)
                         End If
 
                         intOldDenp = intLoopC

@@ -5,7 +5,7 @@ Partial Public Class mFrmF7045HT
     ''' Copies one adjustment row into slip line IDO_GYO of gobjIDOT. intKUBN 11 is a lower and 12 a
     ''' raise; any other value leaves intFRKUBN at 0 and all four difference totals at 0.
     ''' </summary>
-    Private Sub SubIdoT_Date_Set(ByVal Row As System.Data.DataRow, ByVal intKUBN As Integer)
+    Private Sub SubIdoT_Data_Set(ByVal Row As System.Data.DataRow, ByVal intKUBN As Integer)
         Dim lngGYO As Integer
         Dim intFRKUBN As Integer                                 '確定区分 伝票区分:3=仕入訂正＝ 元伝票区分=1:基準
         ' CInt, CLng and CStr throw on a DBNull column, so every column read below must hold a
