@@ -873,7 +873,7 @@ ikou3:
         Dim myNewTable As DataTable = gdtbMain.Clone()
 
         ' Rows of one SIRD slip must be adjacent and in line order. The loops below call
-        ' FncSitz_Instrt_Go only when SIRD_DENP changes, so a slip scattered through the table
+        ' FncSitz_Insert_Go only when SIRD_DENP changes, so a slip scattered through the table
         ' would cause more than one call.
         wkORIGINAL_DS.Sort = strSort
 
@@ -926,7 +926,7 @@ ikou3:
                     wkDENP = wkRow.Item("SIRD_DENP")
 
                     ' A change of SIRD_DENP while an earlier slip is pending calls
-                    ' FncSitz_Instrt_Go before this row is set. Between two calls, only rows of
+                    ' FncSitz_Insert_Go before this row is set. Between two calls, only rows of
                     ' one SIRD_DENP are set. wkDENP_OLD = 0 means nothing is pending yet.
                     If wkDENP <> wkDENP_OLD Then
                         If wkDENP_OLD = 0 Then
@@ -934,7 +934,7 @@ ikou3:
                             '出庫の確定がなかった場合
 
                         Else
-                            If FncSitz_Instrt_Go() Then
+                            If FncSitz_Insert_Go() Then
                                 SubSITZ_Data_Set(wkRow, 3)
                             Else
                                 FncKakuDoUp_Sitz_OutD = False
@@ -956,7 +956,7 @@ ikou3:
             ' qualified, wkDENP_OLD is still 0 and nothing is sent; after a failed send, neither.
             If wkDENP_OLD > 0 AndAlso FncKakuDoUp_Sitz_OutD Then
 
-                If FncSitz_Instrt_Go() Then
+                If FncSitz_Insert_Go() Then
 
                 Else
 
@@ -999,7 +999,7 @@ ikou3:
                             '出庫の確定がなかった場合
 
                         Else
-                            If FncSitz_Instrt_Go() Then
+                            If FncSitz_Insert_Go() Then
                                 SubSITZ_Data_Set(wkRow, 3)
                             Else
                                 FncKakuDoUp_Sitz_OutD = False
@@ -1019,7 +1019,7 @@ ikou3:
 
             If wkDENP_OLD > 0 AndAlso FncKakuDoUp_Sitz_OutD Then
 
-                If FncSitz_Instrt_Go() Then
+                If FncSitz_Insert_Go() Then
 
                 Else
 

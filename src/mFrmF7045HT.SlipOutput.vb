@@ -89,7 +89,7 @@ Partial Public Class mFrmF7045HT
                     If intLoopC <> intOldDenp Then
                         If intOldDenp = 0 Then
                             Call SubSITZ_Data_Set(rowMain, 4)
-                        ElseIf FncSitz_Instrt_Go() = True Then
+                        ElseIf FncSitz_Insert_Go() = True Then
                             '要書き込み
                             Call SubSITZ_Data_Set(rowMain, 4)
                         Else
@@ -108,7 +108,7 @@ Partial Public Class mFrmF7045HT
             ' stays 0 when no row had KUBN 1 and a positive SIRU_DENP, and then nothing is
             ' written; nor is anything after a failed write.
             If intOldDenp > 0 AndAlso FncKakuDoUp_Sitz_OutU Then
-                If FncSitz_Instrt_Go() = False Then
+                If FncSitz_Insert_Go() = False Then
                     FncKakuDoUp_Sitz_OutU = False
                 End If
             End If
@@ -138,7 +138,7 @@ Partial Public Class mFrmF7045HT
                     If intLoopC <> intOldDenp Then
                         If intOldDenp = 0 Then
                             Call SubSITZ_Data_Set(rowMain, 4)
-                        ElseIf FncSitz_Instrt_Go() = True Then
+                        ElseIf FncSitz_Insert_Go() = True Then
                             '要書き込み
                             Call SubSITZ_Data_Set(rowMain, 4)
                         Else
@@ -154,7 +154,7 @@ Partial Public Class mFrmF7045HT
             Next intLoopSub
 
             If intOldDenp > 0 AndAlso FncKakuDoUp_Sitz_OutU Then
-                If FncSitz_Instrt_Go() = False Then
+                If FncSitz_Insert_Go() = False Then
                     FncKakuDoUp_Sitz_OutU = False
                 End If
             End If
@@ -483,15 +483,15 @@ Partial Public Class mFrmF7045HT
         End With
     End Sub
 
-    Private Function FncSitz_Instrt_Go() As Boolean
-        FncSitz_Instrt_Go = True
+    Private Function FncSitz_Insert_Go() As Boolean
+        FncSitz_Insert_Go = True
         With gobjSITZ
 
             ' The history flag is taken from gintIni履歴実行 before every write, so a change to that
             ' setting applies from the next voucher. The insert result is returned, and False
             ' stops the caller's loop.
             .mblnMoniter = (gintIni履歴実行 <> 0)
-            FncSitz_Instrt_Go = .FncIdotz_KAKUDOUP_Insert_Syori
+            FncSitz_Insert_Go = .FncIdotz_KAKUDOUP_Insert_Syori
         End With
     End Function
 #End Region
@@ -591,7 +591,7 @@ Partial Public Class mFrmF7045HT
                         If intOldDenp = 0 Then
                             ' KUBN 1 rows go out as kind 11 and KUBN 5 rows as kind 12.
                             Call SubIdoT_Data_Set(rowMain, 11)
-                        ElseIf FncIDOTZ_Instrt_Go() = True Then
+                        ElseIf FncIDOTZ_Insert_Go() = True Then
                             '要書き込み
                             Call SubIdoT_Data_Set(rowMain, 11)
                         Else
@@ -607,7 +607,7 @@ Partial Public Class mFrmF7045HT
             Next intLoopSub
 
             If intOldDenp > 0 AndAlso FncKakuDoUp_Furikae_Out Then
-                If FncIDOTZ_Instrt_Go() = False Then
+                If FncIDOTZ_Insert_Go() = False Then
                     FncKakuDoUp_Furikae_Out = False
                 End If
             End If
@@ -635,7 +635,7 @@ Partial Public Class mFrmF7045HT
                         If intLoopC <> intOldDenp Then
                             If intOldDenp = 0 Then
                                 Call SubIdoT_Data_Set(rowMain, 12)
-                            ElseIf FncIDOTZ_Instrt_Go() = True Then
+                            ElseIf FncIDOTZ_Insert_Go() = True Then
                                 '要書き込み
                                 Call SubIdoT_Data_Set(rowMain, 12)
                             Else
@@ -651,7 +651,7 @@ Partial Public Class mFrmF7045HT
                 Next intLoopSub
 
                 If intOldDenp > 0 AndAlso FncKakuDoUp_Furikae_Out Then
-                    If FncIDOTZ_Instrt_Go() = False Then
+                    If FncIDOTZ_Insert_Go() = False Then
                         FncKakuDoUp_Furikae_Out = False
                     End If
                 End If

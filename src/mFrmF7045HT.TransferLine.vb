@@ -130,13 +130,13 @@ Partial Public Class mFrmF7045HT
     '======================================================================================
     '   機能.先入先出伝票Idot更新処理
     '======================================================================================
-    Private Function FncIDOTZ_Instrt_Go() As Boolean
+    Private Function FncIDOTZ_Insert_Go() As Boolean
         ' Replaced by the insert result below.
-        FncIDOTZ_Instrt_Go = True
+        FncIDOTZ_Insert_Go = True
         With gobjIDOT
             ' Must be set before the insert, which runs with this history setting.
             .mblnMoniter = (gintIni履歴実行 <> 0)
-            FncIDOTZ_Instrt_Go = .FncIdotz_KAKUDOUP_Insert_Syori()
+            FncIDOTZ_Insert_Go = .FncIdotz_KAKUDOUP_Insert_Syori()
         End With
     End Function
 End Class
