@@ -62,15 +62,15 @@ Partial Public Class mFrmF7045HT
     ''' </summary>
     Private Function Fnc適用データ処理() As Boolean
 
-        Dim mblnReturn As Boolean = True
+        Dim blnReturn As Boolean = True
         Dim I As Integer
         Dim intRecCnt As Integer
         Dim wRow As DataRow
-        Dim stmSort As String
+        Dim strSort As String
 
         intRecCnt = gdtbKakuDoUp.Rows.Count
 
-        stmSort = "S_DATE, TENPO , KUBN "
+        strSort = "S_DATE, TENPO , KUBN "
         With gFrmプリント範囲
 
             .CntFP.mcntFPstrMsg = "格下格上データー処理中です。"
@@ -156,7 +156,7 @@ Partial Public Class mFrmF7045HT
             wView = gdtbMain.DefaultView
             wtableTo = gdtbMain.Clone
 
-            wView.Sort = stmSort
+            wView.Sort = strSort
             For Each rowView In wView
                 wtableTo.ImportRow(rowView.Row)
             Next
@@ -173,7 +173,7 @@ Partial Public Class mFrmF7045HT
             .CntFP.Refresh()
 
         End With
-        Return mblnReturn
+        Return blnReturn
 
     End Function
 
@@ -228,32 +228,32 @@ Partial Public Class mFrmF7045HT
         End Select
     End Sub
     ''' <summary>
-    ''' strGroup is the base of the store's group, so store 215 gives 200. Stores outside 100-399
+    ''' intGroup is the base of the store's group, so store 215 gives 200. Stores outside 100-399
     ''' give 0.
     ''' </summary>
     Private Sub SubgdtbMain_In_Syohn()
-        Dim strGroup As Integer
+        Dim intGroup As Integer
 
         ' The key order must match gdtbMain's five-column primary key, or Rows.Find throws.
-        Dim strKey(4) As Object
+        Dim objKey(4) As Object
         Dim rowFind As DataRow
 
-        strGroup = 0
+        intGroup = 0
         If Item.intTenpo >= 100 And Item.intTenpo < 200 Then
-            strGroup = 100
+            intGroup = 100
         ElseIf Item.intTenpo >= 200 And Item.intTenpo < 300 Then
-            strGroup = 200
+            intGroup = 200
         ElseIf Item.intTenpo >= 300 And Item.intTenpo < 400 Then
-            strGroup = 300
+            intGroup = 300
         End If
 
-        strKey(0) = Item.intS_Date
-        strKey(1) = Item.intTenpo
-        strKey(2) = Item.intKubn
-        strKey(3) = Item.intDenp
-        strKey(4) = Item.intGyo
+        objKey(0) = Item.intS_Date
+        objKey(1) = Item.intTenpo
+        objKey(2) = Item.intKubn
+        objKey(3) = Item.intDenp
+        objKey(4) = Item.intGyo
 
-        rowFind = gdtbMain.Rows.Find(strKey)
+        rowFind = gdtbMain.Rows.Find(objKey)
         ' Product prices are looked up only when the row is first created. A repeated key only
         ' takes the record's values again.
         If rowFind Is Nothing Then
@@ -283,11 +283,11 @@ Partial Public Class mFrmF7045HT
                         SubgdtbMain_In_NewSyohn_UpDate(rowFind)
                     End If
                 Else
-                    .mintTenpo = strGroup
+                    .mintTenpo = intGroup
                     .mlngCd = Item.lngJAN
                     If .fncSyohn_Check Then
 
-                        rowFind("S_TENPO") = strGroup
+                        rowFind("S_TENPO") = intGroup
 
                         If .Fnc在庫売価原価取得 Then
                             SubgdtbMain_In_NewSyohn_UpDate(rowFind)
@@ -373,11 +373,11 @@ Partial Public Class mFrmF7045HT
     ''' </summary>
     Private Function Fnc適用データ取得処理() As Boolean
 
-        Dim mblnReturn As Boolean = True
+        Dim blnReturn As Boolean = True
 
-        Dim stmSort As String
+        Dim strSort As String
 
-        stmSort = " DENP , GYO "
+        strSort = " DENP , GYO "
 
         gdtbKakuDoUp.Clear()
         If Fnc適用データ取得処理_Go() = True Then
@@ -396,7 +396,7 @@ Partial Public Class mFrmF7045HT
                 wtableTo = gdtbKakuDoUp.Clone
 
 
-                wView.Sort = stmSort
+                wView.Sort = strSort
                 For Each rowView In wView
                     wtableTo.ImportRow(rowView.Row)
                 Next
@@ -409,15 +409,15 @@ Partial Public Class mFrmF7045HT
             End If
 
         Else
-            mblnReturn = False
+            blnReturn = False
         End If
 
-        Return mblnReturn
+        Return blnReturn
 
     End Function
     Private Function Fnc適用データ取得処理_Go() As Boolean
 
-        Dim mblnReturn As Boolean = True
+        Dim blnReturn As Boolean = True
 
         With gobjKakuDoUp
             .mudtKEY.mintKAISYA = gintIni会社
@@ -427,11 +427,11 @@ Partial Public Class mFrmF7045HT
 
             .mudtKEY.intTenpoFrom = gFrmプリント範囲.txt店舗From.Text
             .mudtKEY.intTenpoTo = gFrmプリント範囲.txt店舗To.Text
-            mblnReturn = .FncKakuDoUp_Read_F7045HT(gdtbKakuDoUp)
+            blnReturn = .FncKakuDoUp_Read_F7045HT(gdtbKakuDoUp)
 
         End With
 
-        Return mblnReturn
+        Return blnReturn
 
     End Function
     ''' <summary>
@@ -577,10 +577,10 @@ Partial Public Class mFrmF7045HT
         '****************************
         '* ソート処理開始
         '****************************
-        Dim stmSort As String
+        Dim strSort As String
         ' KUBN comes first so that rows of one kind are contiguous and ordered by date and store.
         ' The slip numbering depends on this order.
-        stmSort = "KUBN, S_DATE, TENPO, DENP, GYO "
+        strSort = "KUBN, S_DATE, TENPO, DENP, GYO "
         Dim wView As DataView
         Dim wtableTo As DataTable
         Dim rowView As DataRowView
@@ -589,7 +589,7 @@ Partial Public Class mFrmF7045HT
         wtableTo = gdtbMain.Clone
 
 
-        wView.Sort = stmSort
+        wView.Sort = strSort
         For Each rowView In wView
             wtableTo.ImportRow(rowView.Row)
         Next

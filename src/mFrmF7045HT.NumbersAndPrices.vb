@@ -729,18 +729,18 @@ ikou3:
         Dim IntTenpo As Integer
         Dim Lngjan As Long
 
-        Dim mintKINGAKU As Decimal
-        Dim mintKINGAKU_S As Decimal
-        Dim mintDKIN As Decimal
-        Dim mintDKINS As Decimal
+        Dim decUKIN As Decimal
+        Dim decUKINS As Decimal
+        Dim decDKIN As Decimal
+        Dim decDKINS As Decimal
 
 
         IntTenpo = Row.Item("TENPO")
         Lngjan = Row.Item("JAN")
-        mintKINGAKU = Row.Item("UKIN_N")
-        mintKINGAKU_S = Row.Item("UKINS_N")
-        mintDKIN = Row.Item("DKIN_N")
-        mintDKINS = Row.Item("DKINS_N")
+        decUKIN = Row.Item("UKIN_N")
+        decUKINS = Row.Item("UKINS_N")
+        decDKIN = Row.Item("DKIN_N")
+        decDKINS = Row.Item("DKINS_N")
 
         Dim wksyouhin As New clsSYOHN.mclsSYOHN
 
@@ -771,7 +771,7 @@ ikou3:
 
         ' The argument order is UKINS_N, UKIN_N, DKINS_N, DKIN_N, so each _S amount comes before
         ' its base amount.
-        wkResult_Code_F = wksyouhin.Fnc格下格上適用_UpDate(mintKINGAKU_S, mintKINGAKU, mintDKINS, mintDKIN, wkUPKIND_PRICE, wkUPDEL_REC, 0, 0)
+        wkResult_Code_F = wksyouhin.Fnc格下格上適用_UpDate(decUKINS, decUKIN, decDKINS, decDKIN, wkUPKIND_PRICE, wkUPDEL_REC, 0, 0)
 
         If wkResult_Code_F Then
 

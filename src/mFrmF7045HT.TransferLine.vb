@@ -6,11 +6,11 @@ Partial Public Class mFrmF7045HT
     ''' raise; any other value leaves intFRKUBN at 0 and all four difference totals at 0.
     ''' </summary>
     Private Sub SubIdoT_Data_Set(ByVal Row As System.Data.DataRow, ByVal intKUBN As Integer)
-        Dim lngGYO As Integer
+        Dim intGYO As Integer
         Dim intFRKUBN As Integer                                 '確定区分 伝票区分:3=仕入訂正＝ 元伝票区分=1:基準
         ' CInt, CLng and CStr throw on a DBNull column, so every column read below must hold a
         ' value.
-        lngGYO = CInt(Row.Item("IDO_GYO"))                       'GYO項目
+        intGYO = CInt(Row.Item("IDO_GYO"))                       'GYO項目
         Select Case intKUBN
             Case 11
                 intFRKUBN = gintKAKU_U_DnFlag
@@ -18,7 +18,7 @@ Partial Public Class mFrmF7045HT
                 intFRKUBN = gintKAKU_U_UpFlag
         End Select
         With gobjIDOT
-            If lngGYO = 1 Then                                  '行№＝１は、モニター用行№設定
+            If intGYO = 1 Then                                  '行№＝１は、モニター用行№設定
                 ' A bound of -1 gives an empty array.
                 ReDim .mudtM(-1)                                '明細部用実行時配列再定義(行数)
                 .mintM_udt_Max = 0
@@ -36,11 +36,11 @@ Partial Public Class mFrmF7045HT
                 End With
             End If
             '----- 一旦マッピングされた処理配列にデータセット
-            ReDim Preserve .mudtM(lngGYO)                       'マッピングされた処理配列に新規Index
-            .mintM_udt_Max = lngGYO                             'マッピングされた明細の最大行数
-            With .mudtM(lngGYO)
+            ReDim Preserve .mudtM(intGYO)                       'マッピングされた処理配列に新規Index
+            .mintM_udt_Max = intGYO                             'マッピングされた明細の最大行数
+            With .mudtM(intGYO)
                 .intMKUBN = 0                                   '明細区分
-                .intGYO = lngGYO                                '行№
+                .intGYO = intGYO                                '行№
                 .intBGYO = 1                                    '分類マスター.分類請求印字区分(1.全部印字)
                 .lngTANTO = glngIni担当者                       '担当者
                 .intSIIRE = CInt(Row.Item("SIIRE"))             '仕入先
