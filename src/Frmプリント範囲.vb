@@ -102,7 +102,7 @@ Namespace Frmプリント範囲
 
     ''' <summary>One command-line argument (split on commas).</summary>
     Public Structure udtCommandData
-        Public mstrConnand As String
+        Public mstrCommand As String
     End Structure
 
     ''' <summary>

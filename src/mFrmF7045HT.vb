@@ -527,7 +527,7 @@ Partial Public Class mFrmF7045HT
         ' value in element 1 turns it on. In VB string comparison an empty string equals Nothing,
         ' so an empty argument also leaves auto-run off. Element 1 must exist or this line throws.
         If gblnAutoRun <> True Then
-            If gudtCommandData(1).mstrConnand = Nothing Then
+            If gudtCommandData(1).mstrCommand = Nothing Then
                 gblnAutoRun = False
             Else
                 gblnAutoRun = True
