@@ -601,7 +601,6 @@ ikou3:
 
         Dim wkobjSyohn As New clsSYOHN.mclsSYOHN
 
-        Dim wkobjSyohn_Pr = gobjSyohnPR
 
 
         FncNew_syohn = True
@@ -633,7 +632,7 @@ ikou3:
             If wkobjSyohn.Fnc送信商品ファイル処理(1) Then
 
 
-                With wkobjSyohn_Pr
+                With gobjSyohnPR
                     .mintKAISYA = gintIni会社
                     .mintTENPO = intTenpo
                     .mlngCD = lngJAN
@@ -650,7 +649,7 @@ ikou3:
                     wkSQL = ""
                     gobjSyohnPR.subSYOHN_To_SYOHNPR_SQL(wkSQL)
 
-                    If wkobjSyohn_Pr.FncSQL_write_Exec_No(wkSQL) Then
+                    If gobjSyohnPR.FncSQL_write_Exec_No(wkSQL) Then
 
                     Else
                         FncNew_syohn = False
@@ -720,7 +719,6 @@ ikou3:
         FncUpDate_syohn = True
 
         Dim wkSQL As String
-        Dim wkobjSyohn_Pr = gobjSyohnPR
 
         Dim wkUPDEL_REC = True
         Dim wkUPKIND_PRICE = False
@@ -784,7 +782,7 @@ ikou3:
 
             If wksyouhin.Fnc送信商品ファイル処理(1) Then
 
-                With wkobjSyohn_Pr
+                With gobjSyohnPR
                     .mintKAISYA = gintIni会社
                     .mintTENPO = IntTenpo
                     .mlngCD = Lngjan
@@ -800,7 +798,7 @@ ikou3:
                     wkSQL = ""
                     gobjSyohnPR.subSYOHN_To_SYOHNPR_SQL(wkSQL)
 
-                    If wkobjSyohn_Pr.FncSQL_write_Exec_No(wkSQL) Then
+                    If gobjSyohnPR.FncSQL_write_Exec_No(wkSQL) Then
 
                     Else
                         FncUpDate_syohn = False

@@ -395,7 +395,6 @@ Partial Public Class mFrmF7045HT
 
     '###########################################################################
     Public Sub gFrmプリント範囲_Out(ByVal e As Integer)
-        Dim i As Integer
         Dim FrmH_SET As FrmHACYU_設定
 
         ' This stays True for the whole handler, so change events raised by the screen updates
@@ -718,12 +717,7 @@ Partial Public Class mFrmF7045HT
     Private Sub Sub日付設定処理()
 
         Dim intRep As Integer
-        Dim strDate As String
         Dim intDate As Integer
-
-
-        Dim int位置 As Integer
-        Dim intLen As Integer       '長さ
 
         With gFrmプリント範囲
             intDate = CInt(Replace(.txt年月From.Text, "/", ""))
@@ -753,7 +747,6 @@ Partial Public Class mFrmF7045HT
     '引数                : intDD        =   指定日(99:末日)
     '###########################################################################
     Private Sub subTxT日付To_Set(ByVal intDD As Integer)
-        Dim strDate As String
         Dim int指定年月 As Integer
         Dim int末日 As Integer
         Dim dt指定年月日 As Date
@@ -800,14 +793,12 @@ Partial Public Class mFrmF7045HT
     '###########################################################################
     Private Sub Sub実行処理()
 
-        Dim strメッセージ As String
-
         With gFrmプリント範囲
 
             ' Kept in a field because the no-data log entry below reports this date.
             mintdate = CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", ""))
             'Tax率の処理に移る
-            Call SubTax_Ritu_Get(CInt(mintdate))
+            Call SubTax_Ritu_Get(mintdate)
 
         End With
 
@@ -825,8 +816,7 @@ Partial Public Class mFrmF7045HT
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
 
-                strメッセージ = .mstrMsg_1
-                MsgBox(strメッセージ)
+                MsgBox(.mstrMsg_1)
 
             End With
 
