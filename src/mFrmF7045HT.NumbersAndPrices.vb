@@ -206,10 +206,10 @@ ikou3:
         Dim wkSIRU_DENP As Integer
         Dim wkSIRU_DENP_PR As Integer
 
-        Dim Idx_Tenpo As Integer
+        Dim wkTenpo_Old As Integer
 
-        Dim Idx_Sire As Integer
-        Dim Idx_S_Date As Integer
+        Dim wkSire_Old As Integer
+        Dim wkS_Date_Old As Integer
 
         Dim wkGYO As Integer
 
@@ -233,11 +233,11 @@ ikou3:
         If gintKAKU_D_DnFlag = 91 Then
             '確定数存在する
 
-            Idx_Tenpo = -1
-            Idx_Sire = -1
+            wkTenpo_Old = -1
+            wkSire_Old = -1
 
             wkGYO = 0
-            Idx_S_Date = -1
+            wkS_Date_Old = -1
 
             For i = 0 To intRecCnt - 1
 
@@ -260,10 +260,10 @@ ikou3:
 
                     wkS_Date = wkRow.Item("S_DATE")
 
-                    If wkTenpo <> Idx_Tenpo Or _
-                        wkSire <> Idx_Sire Or _
+                    If wkTenpo <> wkTenpo_Old Or _
+                        wkSire <> wkSire_Old Or _
                         wkGYO > 99 OrElse _
-                        wkS_Date <> Idx_S_Date Then
+                        wkS_Date <> wkS_Date_Old Then
                         '項目が１つでも違ったら伝票をかえる
 
 
@@ -287,10 +287,10 @@ ikou3:
                     wkRow.Item("SIRD_GYO") = wkGYO
 
 
-                    Idx_Tenpo = wkTenpo
-                    Idx_Sire = wkSire
+                    wkTenpo_Old = wkTenpo
+                    wkSire_Old = wkSire
 
-                    Idx_S_Date = wkS_Date
+                    wkS_Date_Old = wkS_Date
                 End If
 
             Next i
@@ -302,11 +302,11 @@ ikou3:
         ' slip.
         If gintKAKU_U_DnFlag = 91 Then
 
-            Idx_Tenpo = -1
-            Idx_Sire = -1
+            wkTenpo_Old = -1
+            wkSire_Old = -1
 
             wkGYO = 0
-            Idx_S_Date = -1
+            wkS_Date_Old = -1
 
             For i = 0 To intRecCnt - 1
 
@@ -329,10 +329,10 @@ ikou3:
 
                     wkS_Date = wkRow.Item("S_DATE")
 
-                    If wkTenpo <> Idx_Tenpo Or _
-                        wkSire <> Idx_Sire Or _
+                    If wkTenpo <> wkTenpo_Old Or _
+                        wkSire <> wkSire_Old Or _
                         wkGYO > 99 OrElse _
-                        wkS_Date <> Idx_S_Date Then
+                        wkS_Date <> wkS_Date_Old Then
                         '項目が１つでも違ったら伝票をかえる
 
 
@@ -353,10 +353,10 @@ ikou3:
                     wkRow.Item("SIRU_DENP_PR") = wkSIRU_DENP_PR
                     wkRow.Item("SIRU_GYO") = wkGYO
 
-                    Idx_Tenpo = wkTenpo
-                    Idx_Sire = wkSire
+                    wkTenpo_Old = wkTenpo
+                    wkSire_Old = wkSire
 
-                    Idx_S_Date = wkS_Date
+                    wkS_Date_Old = wkS_Date
                 End If
 
             Next i
@@ -384,10 +384,10 @@ ikou3:
         Dim wkSIRU_DENP As Integer
         Dim wkSIRU_DENP_PR As Integer
 
-        Dim Idx_Tenpo As Integer
+        Dim wkTenpo_Old As Integer
 
-        Dim Idx_Sire As Integer
-        Dim Idx_S_Date As Integer
+        Dim wkSire_Old As Integer
+        Dim wkS_Date_Old As Integer
 
         Dim wkGYO As Integer
 
@@ -410,11 +410,11 @@ ikou3:
 
         If gintKAKU_D_UpFlag = 91 Then
 
-            Idx_Tenpo = -1
-            Idx_Sire = -1
+            wkTenpo_Old = -1
+            wkSire_Old = -1
 
             wkGYO = 0
-            Idx_S_Date = -1
+            wkS_Date_Old = -1
 
             For i = 0 To intRecCnt - 1
 
@@ -436,10 +436,10 @@ ikou3:
 
                     wkS_Date = wkRow.Item("S_DATE")
 
-                    If wkTenpo <> Idx_Tenpo Or _
-                        wkSire <> Idx_Sire Or _
+                    If wkTenpo <> wkTenpo_Old Or _
+                        wkSire <> wkSire_Old Or _
                         wkGYO > 99 OrElse _
-                        wkS_Date <> Idx_S_Date Then
+                        wkS_Date <> wkS_Date_Old Then
 
                         gobjCommDB.pfcGetSirtzSEQ_999()
                         wkSIRD_DENP = gobjCommDB.mintSirtzSEQ_999
@@ -459,10 +459,10 @@ ikou3:
                     wkRow.Item("SIRD_GYO") = wkGYO
 
 
-                    Idx_Tenpo = wkTenpo
-                    Idx_Sire = wkSire
+                    wkTenpo_Old = wkTenpo
+                    wkSire_Old = wkSire
 
-                    Idx_S_Date = wkS_Date
+                    wkS_Date_Old = wkS_Date
                 End If
 
             Next i
@@ -471,11 +471,11 @@ ikou3:
 
         If gintKAKU_U_UpFlag = 91 Then
 
-            Idx_Tenpo = -1
-            Idx_Sire = -1
+            wkTenpo_Old = -1
+            wkSire_Old = -1
 
             wkGYO = 0
-            Idx_S_Date = -1
+            wkS_Date_Old = -1
 
             For i = 0 To intRecCnt - 1
 
@@ -498,10 +498,10 @@ ikou3:
 
                     wkS_Date = wkRow.Item("S_DATE")
 
-                    If wkTenpo <> Idx_Tenpo Or _
-                        wkSire <> Idx_Sire Or _
+                    If wkTenpo <> wkTenpo_Old Or _
+                        wkSire <> wkSire_Old Or _
                         wkGYO > 99 OrElse _
-                        wkS_Date <> Idx_S_Date Then
+                        wkS_Date <> wkS_Date_Old Then
 
                         gobjCommDB.pfcGetSirtzSEQ_999()
                         wkSIRU_DENP = gobjCommDB.mintSirtzSEQ_999
@@ -520,10 +520,10 @@ ikou3:
                     wkRow.Item("SIRU_DENP_PR") = wkSIRU_DENP_PR
                     wkRow.Item("SIRU_GYO") = wkGYO
 
-                    Idx_Tenpo = wkTenpo
-                    Idx_Sire = wkSire
+                    wkTenpo_Old = wkTenpo
+                    wkSire_Old = wkSire
 
-                    Idx_S_Date = wkS_Date
+                    wkS_Date_Old = wkS_Date
                 End If
 
             Next i
