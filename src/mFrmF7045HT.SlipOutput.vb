@@ -18,7 +18,7 @@ Partial Public Class mFrmF7045HT
     '　機能　：仕入返品・追加伝票の出力
     '****************************************************
     Private Function FncKakuDoUp_Sitz_OutU() As Boolean
-        Dim intLoopC As Integer
+        Dim intDenp As Integer
         Dim intOldDenp As Integer
         Dim rowMain As DataRow
         Dim intLoopSub As Integer
@@ -81,12 +81,12 @@ Partial Public Class mFrmF7045HT
 
                 rowMain = gdtbMain.Rows(intLoopSub)
                 If CInt(rowMain.Item("KUBN")) = 1 And CInt(rowMain.Item("SIRU_DENP")) > 0 Then
-                    intLoopC = CInt(rowMain.Item("SIRU_DENP"))
+                    intDenp = CInt(rowMain.Item("SIRU_DENP"))
                     ' A new voucher number first writes the voucher built so far, then loads this
                     ' row into a fresh one. On the first qualifying row there is nothing to write
                     ' yet. If the write fails, the function returns False and this row is not
                     ' loaded.
-                    If intLoopC <> intOldDenp Then
+                    If intDenp <> intOldDenp Then
                         If intOldDenp = 0 Then
                             Call SubSITZ_Data_Set(rowMain, 4)
                         ElseIf FncSitz_Insert_Go() = True Then
@@ -100,7 +100,7 @@ Partial Public Class mFrmF7045HT
                         Call SubSITZ_Data_Set(rowMain, 4)
                     End If
 
-                    intOldDenp = intLoopC
+                    intOldDenp = intDenp
                 End If
             Next intLoopSub
 
@@ -134,8 +134,8 @@ Partial Public Class mFrmF7045HT
 
                 rowMain = gdtbMain.Rows(intLoopSub)
                 If CInt(rowMain.Item("KUBN")) = 5 And CInt(rowMain.Item("SIRU_DENP")) > 0 Then
-                    intLoopC = CInt(rowMain.Item("SIRU_DENP"))
-                    If intLoopC <> intOldDenp Then
+                    intDenp = CInt(rowMain.Item("SIRU_DENP"))
+                    If intDenp <> intOldDenp Then
                         If intOldDenp = 0 Then
                             Call SubSITZ_Data_Set(rowMain, 4)
                         ElseIf FncSitz_Insert_Go() = True Then
@@ -149,7 +149,7 @@ Partial Public Class mFrmF7045HT
                         Call SubSITZ_Data_Set(rowMain, 4)
                     End If
 
-                    intOldDenp = intLoopC
+                    intOldDenp = intDenp
                 End If
             Next intLoopSub
 
@@ -525,7 +525,7 @@ Partial Public Class mFrmF7045HT
     '　機能　：H7045NS振替出力処理
     '****************************************************
     Private Function FncKakuDoUp_Furikae_Out() As Boolean
-        Dim intLoopC As Integer
+        Dim intDenp As Integer
         Dim intOldDenp As Integer
         Dim rowMain As DataRow
         Dim intLoopSub As Integer
@@ -586,8 +586,8 @@ Partial Public Class mFrmF7045HT
 
                 rowMain = gdtbMain.Rows(intLoopSub)
                 If CInt(rowMain.Item("KUBN")) = 1 And CInt(rowMain.Item("IDO_DENP")) > 0 Then
-                    intLoopC = CInt(rowMain.Item("IDO_DENP"))
-                    If intLoopC <> intOldDenp Then
+                    intDenp = CInt(rowMain.Item("IDO_DENP"))
+                    If intDenp <> intOldDenp Then
                         If intOldDenp = 0 Then
                             ' KUBN 1 rows go out as kind 11 and KUBN 5 rows as kind 12.
                             Call SubIdoT_Data_Set(rowMain, 11)
@@ -602,7 +602,7 @@ Partial Public Class mFrmF7045HT
                         Call SubIdoT_Data_Set(rowMain, 11)
                     End If
 
-                    intOldDenp = intLoopC
+                    intOldDenp = intDenp
                 End If
             Next intLoopSub
 
@@ -631,8 +631,8 @@ Partial Public Class mFrmF7045HT
 
                     rowMain = gdtbMain.Rows(intLoopSub)
                     If CInt(rowMain.Item("KUBN")) = 5 And CInt(rowMain.Item("IDO_DENP")) > 0 Then
-                        intLoopC = CInt(rowMain.Item("IDO_DENP"))
-                        If intLoopC <> intOldDenp Then
+                        intDenp = CInt(rowMain.Item("IDO_DENP"))
+                        If intDenp <> intOldDenp Then
                             If intOldDenp = 0 Then
                                 Call SubIdoT_Data_Set(rowMain, 12)
                             ElseIf FncIDOTZ_Insert_Go() = True Then
@@ -646,7 +646,7 @@ Partial Public Class mFrmF7045HT
                             Call SubIdoT_Data_Set(rowMain, 12)
                         End If
 
-                        intOldDenp = intLoopC
+                        intOldDenp = intDenp
                     End If
                 Next intLoopSub
 
